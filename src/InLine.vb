@@ -65,7 +65,7 @@ Public Class InLine
         For j As Integer = 0 To nodes.Count - 1
             node = nodes.Item(j)
             ' Task entries without FilePath are ignored.
-            If node.Attributes.Item("FilePath") Is Nothing Then
+            If node.Attributes.ItemOf("FilePath") Is Nothing Then
                 Continue For
             End If
 
@@ -105,7 +105,7 @@ Public Class InLine
 
         For j As Integer = 0 To nodes.Count - 1
             node = nodes.Item(j)
-            If node.Attributes.Item("Name") Is Nothing Then
+            If node.Attributes.ItemOf("Name") Is Nothing Then
                 Continue For
             End If
             If node.Attributes.GetNamedItem("Name").Value = settingName Then
@@ -137,7 +137,7 @@ Public Class InLine
 
         For j As Integer = 0 To nodes.Count - 1
             node = nodes.Item(j)
-            If node.Attributes.Item("Name") Is Nothing Then
+            If node.Attributes.ItemOf("Name") Is Nothing Then
                 Continue For
             End If
             ' Replaces an existing task of the same name, so names stay unique in the file.
