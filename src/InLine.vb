@@ -184,6 +184,10 @@ hErr:
         TextBox1.Clear()
         TextBox2.Clear()
         m_dst = Nothing
+        For i As Integer = FlowLayoutPanel1.Controls.Count - 1 To 0 Step -1
+            ToolTip1.SetToolTip(FlowLayoutPanel1.Controls.Item(i), Nothing)
+            FlowLayoutPanel1.Controls.Item(i).Dispose()
+        Next
         FlowLayoutPanel1.Controls.Clear()
         ListView1.Clear()
         RefreshControlsStat()
@@ -568,6 +572,10 @@ hErr:
 
         ListView1.Items.Clear()
         ListView1.Columns.Clear()
+        For i As Integer = FlowLayoutPanel1.Controls.Count - 1 To 0 Step -1
+            ToolTip1.SetToolTip(FlowLayoutPanel1.Controls.Item(i), Nothing)
+            FlowLayoutPanel1.Controls.Item(i).Dispose()
+        Next
         FlowLayoutPanel1.Controls.Clear()
         FlowLayoutPanel1.Padding = New System.Windows.Forms.Padding(0, 3, 3, 3)
         Dim listColWidths As New List(Of Integer)
@@ -665,6 +673,7 @@ hErr:
             txt.Text = ""
         Next
         m_Clearing = False
+        refreshDataList()
     End Sub
 
     Private Sub txt_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs)
@@ -894,11 +903,16 @@ hErr:
                 Exit Function
             End If
             Dim listitem As ListViewItem = ListView1.SelectedItems.Item(0)
+            Err.Clear()
             For i As Integer = 0 To listitem.SubItems.Count - 1
                 ' Each value goes one column to the right of the target's first cell, in lv_dst
                 ' order, written as the displayed string.
                 target.Cells(1, 1).Offset(0, i).Value() = listitem.SubItems(i).Text
             Next
+            If Err.Number <> 0 Then
+                lbl_stat.Text = DoWriteErr
+                Return False
+            End If
 
             ' "$B$7" is shown as "B7".
             lbl_stat.Text = "已成功写入一条记录到 " + target.Address.Replace("$", "") + " 所在行"

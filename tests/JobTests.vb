@@ -193,6 +193,10 @@ Public Class JobTests
             Dim rows As String() = IO.File.ReadAllLines(path)
             Assert.Equal("张三,A123,北京,,李四,B456,上海", rows(1))
             Assert.Equal("李四,B456,上海,,李四,B456,上海", rows(2))
+            IO.File.Delete(path)
+            IO.Directory.CreateDirectory(path)
+            Assert.False(s.Form.DoWirteExcel())
+            Assert.Equal("无法写入，发生错误", s.Form.lbl_stat.Text)
         End Using
     End Sub
 
@@ -214,6 +218,7 @@ Public Class JobTests
             s.Boxes()(2).Text = "北"
             s.Form.Button11.PerformClick()
             Assert.All(s.Boxes(), Sub(box) Assert.Equal("", box.Text))
+            Assert.Equal({"名称", "张三", "李四", "王五"}, Session.Texts(s.Form.ListView1))
             s.Boxes()(1).Text = "B"
             Assert.Equal({"李四"}, Session.Texts(s.Form.ListView1))
         End Using
