@@ -12,7 +12,7 @@ Public Class InLine
 
     End Sub
    
-    Private Sub AutoFilTable_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub InLine_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
         On Error Resume Next
 
         ListView1.Columns.Add("A列", 120)
@@ -39,7 +39,7 @@ Public Class InLine
         cb_settings.Items.Add(UserDefineSetting)
         cb_settings.Text = UserDefineSetting
 
-        ReadAllbSetting(m_dic)
+        ReadAllSetting(m_dic)
 
         For Each item As KeyValuePair(Of String, SettingItem) In m_dic
             cb_settings.Items.Add(item.Key)
@@ -50,7 +50,7 @@ Public Class InLine
     ''' A missing or unreadable file is skipped by On Error Resume Next. The dictionary is then
     ''' empty and the function still returns True.
     ''' </summary>
-    Private Function ReadAllbSetting(ByRef settingDic As Dictionary(Of String, SettingItem)) As Boolean
+    Private Function ReadAllSetting(ByRef settingDic As Dictionary(Of String, SettingItem)) As Boolean
         On Error Resume Next
         Dim xmls As XmlDocument = New XmlDocument()
         ' External DTDs and entities are not fetched while loading.
@@ -236,8 +236,8 @@ hErr:
             CheckBox1.Checked = False
         End If
 
-        ' initByRanegSrc clears lv_dst, so the saved columns must be restored after it.
-        initByRanegSrc()
+        ' initByRangeSrc clears lv_dst, so the saved columns must be restored after it.
+        initByRangeSrc()
 
         Dim fillColArr As String() = item.fillCols.Split(";")
         Dim key As String
@@ -311,7 +311,7 @@ hErr:
         If AddSetting(item) Then
             lbl_stat.Text = "已保存配置：" + item.name
             ' Reloads from the file so m_dic matches what was saved.
-            ReadAllbSetting(m_dic)
+            ReadAllSetting(m_dic)
             If Not cb_settings.Items.Contains(item.name) Then
                 Call cb_settings.Items.Add(item.name)
             End If
@@ -354,11 +354,11 @@ hErr:
         End If
 
         m_src = tar
-        initByRanegSrc()
+        initByRangeSrc()
 
     End Sub
 
-    Private Sub initByRanegSrc()
+    Private Sub initByRangeSrc()
         ' Limits the picked range to the sheet's used area, so a whole-column pick like A:D
         ' shrinks to the rows that hold data. With no overlap Intersect returns Nothing, and the
         ' check below stops there.
@@ -881,7 +881,7 @@ hErr:
         Return MyBase.ProcessCmdKey(msg, keyData)
     End Function
 
-    Public Function DoWirteExcel() As Boolean
+    Public Function DoWriteExcel() As Boolean
         On Error Resume Next
         Const DoWriteErr As String = "无法写入，发生错误"
         ' Only a single selected row is written.
@@ -948,12 +948,12 @@ hErr:
     End Function
 
     Private Sub ListView1_DoubleClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ListView1.DoubleClick
-        DoWirteExcel()
+        DoWriteExcel()
     End Sub
 
     Private Sub ListView1_KeyDown(ByVal sender As System.Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles ListView1.KeyDown
         If e.KeyCode = System.Windows.Forms.Keys.Enter Then
-            DoWirteExcel()
+            DoWriteExcel()
         End If
     End Sub
 

@@ -188,14 +188,14 @@ Public Class JobTests
             s.Form.ListView1.Items(0).Selected = True
             Dim enter As Object() = {New KeyEventArgs(Keys.Enter)}
             GetType(Control).GetMethod("OnKeyDown", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(s.Form.ListView1, enter)
-            Assert.True(s.Form.DoWirteExcel())
+            Assert.True(s.Form.DoWriteExcel())
             Assert.Equal("已成功写入一条记录到 E3 所在行", s.Form.lbl_stat.Text)
             Dim rows As String() = IO.File.ReadAllLines(path)
             Assert.Equal("张三,A123,北京,,李四,B456,上海", rows(1))
             Assert.Equal("李四,B456,上海,,李四,B456,上海", rows(2))
             IO.File.Delete(path)
             IO.Directory.CreateDirectory(path)
-            Assert.False(s.Form.DoWirteExcel())
+            Assert.False(s.Form.DoWriteExcel())
             Assert.Equal("无法写入，发生错误", s.Form.lbl_stat.Text)
         End Using
     End Sub
