@@ -427,11 +427,11 @@ hErr:
     End Sub
 
     Private Sub TextBox1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles TextBox1.Click
-        Button1_Click(vbNull, System.EventArgs.Empty)
+        Button1_Click(Nothing, System.EventArgs.Empty)
     End Sub
 
     Private Sub TextBox2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles TextBox2.Click
-        Button2_Click(vbNull, System.EventArgs.Empty)
+        Button2_Click(Nothing, System.EventArgs.Empty)
     End Sub
 
     Private Sub Button3_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button3.Click
