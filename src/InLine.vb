@@ -218,7 +218,6 @@ hErr:
         ' Otherwise the workbook is requested again.
         If Not m_srcbook Is Nothing Then
             If m_srcbook.FullName <> item.filePath Then
-                m_srcbook = Nothing
                 m_srcbook = OpExcel.Instance.AskForWorkbook(item.filePath)
             End If
         Else
@@ -581,8 +580,7 @@ hErr:
         Dim listColWidths As New List(Of Integer)
 
         If (m_dic.ContainsKey(m_curSettingName)) Then
-            Dim strColWidths As String = ""
-            strColWidths = m_dic.Item(m_curSettingName).fillColsWidth
+            Dim strColWidths As String = m_dic.Item(m_curSettingName).fillColsWidth
 
             For Each itemStr As String In strColWidths.Split(";")
                 If IsNumeric(itemStr) Then
@@ -852,7 +850,7 @@ hErr:
 
         ' This runs last, so Button5 follows m_dst alone, overriding the state set from lv_dst
         ' above.
-        If (m_dst Is Nothing Or m_dst Is Nothing) Then
+        If m_dst Is Nothing Then
             Button5.Enabled = False
 
         Else
