@@ -1,9 +1,10 @@
 Imports System.Xml
 
 ''' <summary>
-''' One test a job of shared/JOBS.md, then the rules and error paths the jobs rest on.
+''' One test for each task a user does with the form, then the rules and error paths those
+''' tasks rest on.
 ''' </summary>
-Public Class JobTests
+Public Class InLineTests
     Private Shared ReadOnly Data As String() = {"名称,编号,城市", "张三,A123,北京", "李四,B456,上海", "王五,a123,广州"}
 
     Private Shared Function Task(ByVal name As String, ByVal path As String, Optional ByVal fillCols As String = "3;1;", Optional ByVal widths As String = "", Optional ByVal range As String = "$A$1:$C$4") As String
